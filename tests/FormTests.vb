@@ -36,7 +36,8 @@ Public Class FormTests
         Loop
     End Sub
 
-    ' Clicks a button; a timer on this thread closes each message box that the click shows and keeps its text.
+    ' Clicks a button; a timer on this thread closes each message box that the click shows and keeps its
+    ' text, which Mono's message box holds in msgbox_text.
     Private Sub ClickButton(ByVal name As String)
         Dim closer As New Timer With {.Interval = 100}
         AddHandler closer.Tick,
