@@ -15,7 +15,7 @@ Module Device
         ' Both requests are at least 8 bytes long; a write says in byte 6 how many follow.
         Do While ReadBytes(input, frame, 0, 8)
             Dim length = If(frame(1) = 16, 9 + frame(6), 8)
-            If frame(1) = 16 AndAlso Not ReadBytes(input, frame, 8, length - 8) Then Return
+            If Not ReadBytes(input, frame, 8, length - 8) Then Return
             If (frame(1) <> 3 AndAlso frame(1) <> 16) OrElse Not CrcMatches(frame, length) OrElse frame(0) <> value >> 8 Then Continue Do
 
             Dim reply() As Byte

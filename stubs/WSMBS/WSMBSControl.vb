@@ -72,7 +72,7 @@ Public Class WSMBSControl
 
     Public Function ReadHoldingRegisters(ByVal slave As Byte, ByVal address As UShort, ByVal quantity As Integer, ByVal registers() As Short) As Result
         Dim reply() As Byte = Nothing
-        Dim res = Transact({slave, 3, CByte(address >> 8), CByte(address And &HFF), CByte(quantity >> 8), CByte(quantity And &HFF)}, 5 + 2 * quantity, reply)
+        Dim res = Transact(Header(slave, 3, address, quantity).ToArray(), 5 + 2 * quantity, reply)
         If res = Result.NoError Then
             For n = 0 To quantity - 1
                 registers(n) = BitConverter.ToInt16({reply(4 + 2 * n), reply(3 + 2 * n)}, 0)
@@ -82,12 +82,17 @@ Public Class WSMBSControl
     End Function
 
     Public Function WriteMultipleRegisters(ByVal slave As Byte, ByVal address As UShort, ByVal quantity As Integer, ByVal registers() As Short) As Result
-        Dim request As New List(Of Byte) From {slave, 16, CByte(address >> 8), CByte(address And &HFF), CByte(quantity >> 8), CByte(quantity And &HFF), CByte(2 * quantity)}
+        Dim request = Header(slave, 16, address, quantity)
+        request.Add(CByte(2 * quantity))
         For n = 0 To quantity - 1
             request.Add(CByte((registers(n) >> 8) And &HFF))
             request.Add(CByte(registers(n) And &HFF))
         Next
         Return Transact(request.ToArray(), 8, Nothing)
+    End Function
+
+    Private Function Header(ByVal slave As Byte, ByVal code As Byte, ByVal address As UShort, ByVal quantity As Integer) As List(Of Byte)
+        Return New List(Of Byte) From {slave, code, CByte(address >> 8), CByte(address And &HFF), CByte(quantity >> 8), CByte(quantity And &HFF)}
     End Function
 
     ' Sends a request and reads its reply of the given length (5 bytes for an exception reply)
