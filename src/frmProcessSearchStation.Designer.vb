@@ -37,7 +37,7 @@ Partial Class frmProcessSearchStation
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(563, 63)
         Me.Controls.Add(Me.prbSearch)
-        Me.Icon = New System.Drawing.Icon("scs.ico")
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Name = "frmProcessSearchStation"
         Me.Text = "Searching for the device"
         Me.ResumeLayout(False)

@@ -71,6 +71,7 @@ Public Class FormTests
     <InlineData(0, "0")>
     <InlineData(1, "32")>
     Public Sub ScanFindsTheDeviceByTheProductsRegister(ByVal product As Integer, ByVal register As String)
+        File.Delete("scs.ico") ' the search window takes its icon from its resources, not the working directory
         LayLine(register, "&H73C")
         Scan(product)
         Assert.Equal("7", Find("txtModAddr").Text)
