@@ -15,30 +15,30 @@ Public Class frmConfigModbus
     Public modAddr As Byte
     Public i As Byte
     Public registers(2) As Short
-    Public temp1 As Short
-    Public modbusAddr As UInt16
+    Public lowByte As Short
+    Public newModAddr As UInt16
 
     Private Sub btnChange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChange.Click
         ' Keeps the low byte read during the scan so the write changes only the address byte.
-        temp1 = registers(0) And &HFF 'Dummy address
+        lowByte = registers(0) And &HFF 'Dummy address
         Try
-            modbusAddr = Convert.ToUInt16(txtNewModAddr.Text)
+            newModAddr = Convert.ToUInt16(txtNewModAddr.Text)
         Catch
             MessageBox.Show("ID range is 1-32", "ELVOVEX ID Programmer", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return
         End Try
         ' Convert rejects empty, non-numeric or negative text; zero and values over 32 are caught
         ' here.
-        If modbusAddr < 1 Or modbusAddr > 32 Then
+        If newModAddr < 1 Or newModAddr > 32 Then
             MessageBox.Show("Slave range is 1-32", "ELVOVEX ID Programmer", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
 
         ' The new address goes into the high byte, e.g. 5 becomes &H500; with a low byte of &H3C
         ' the register becomes &H53C.
-        modbusAddr = modbusAddr * &H100
+        newModAddr = newModAddr * &H100
 
-        registers(0) = modbusAddr Or temp1
+        registers(0) = newModAddr Or lowByte
         Result = WsmbsControl.WriteMultipleRegisters(modAddr, address, 1, registers)
         If Result = 303 Or Result = WSMBS.Result.NoError Then
             MessageBox.Show("Modbus address changed", "ELVOVEX ID Programmer", MessageBoxButtons.OK, MessageBoxIcon.Information)
