@@ -40,7 +40,7 @@ Public Class frmConfigModbus
 
         registers(0) = newModAddr Or lowByte
         Result = WsmbsControl.WriteMultipleRegisters(modAddr, address, 1, registers)
-        If Result = 303 Or Result = WSMBS.Result.NoError Then
+        If Result = WSMBS.Result.Timeout Or Result = WSMBS.Result.NoError Then
             MessageBox.Show("Modbus address changed", "ELVOVEX ID Programmer", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Else
             MessageBox.Show("Operation failure", "ELVOVEX ID Programmer", MessageBoxButtons.OK, MessageBoxIcon.Error)
