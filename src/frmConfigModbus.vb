@@ -27,8 +27,7 @@ Public Class frmConfigModbus
             MessageBox.Show("ID range is 1-32", "ELVOVEX ID Programmer", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return
         End Try
-        ' Convert rejects empty, non-numeric or negative text; zero and values over 32 are caught
-        ' here.
+        ' Convert rejects empty, non-numeric or negative text; zero and values over 32 are caught here.
         If newModAddr < 1 Or newModAddr > 32 Then
             MessageBox.Show("Slave range is 1-32", "ELVOVEX ID Programmer", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
@@ -82,8 +81,7 @@ Public Class frmConfigModbus
         WsmbsControl.BaudRate = 19200
         WsmbsControl.StopBits = 1
         WsmbsControl.Parity = Parity.Even
-        ' Each silent address costs a timeout, so an empty line scans in roughly 32 × 250 ms = 8
-        ' s.
+        ' Each silent address costs a timeout, so an empty line scans in roughly 32 × 250 ms = 8 s.
         WsmbsControl.ResponseTimeout = 250
 
         Result = WsmbsControl.Open
